@@ -80,6 +80,7 @@ Partial Class Export
         '
         'btnOptions
         '
+        Me.btnOptions.CausesValidation = False
         Me.btnOptions.Location = New System.Drawing.Point(14, 114)
         Me.btnOptions.Name = "btnOptions"
         Me.btnOptions.Size = New System.Drawing.Size(75, 23)

@@ -164,6 +164,17 @@ Partial Public Class Export
     End Sub
 
 
+    Private Sub m_impl_ExportComplete()
+        'Publish the finished gallery; a local copy completes here, FTP through FTPComplete
+        If ExportSettings.UseFTP Then
+            m_impl.DoFTP()
+        Else
+            m_impl.CopyToLocalFolder()
+            Me.doCompletion()
+        End If
+
+    End Sub
+
     Private Sub m_impl_FTPComplete() Handles m_impl.FTPComplete
         'Here, we know there's either no export or FTP is complete
         Me.doCompletion()

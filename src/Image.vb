@@ -189,7 +189,10 @@ Public Class Image
 
         ' imageResize disposes the source bitmap, which releases GDI+'s hold on the source file.
         img = imageResize(img, Height, Width)
-        img.Save(outputFile, ImageFormat.Jpeg)
+        ' Saved through a FileStream, whose path the runtime maps, so the file lands in its folder.
+        Using output As New FileStream(outputFile, FileMode.Create)
+            img.Save(output, ImageFormat.Jpeg)
+        End Using
         img.Dispose()
         img = Nothing
 
