@@ -24,6 +24,7 @@ Partial Public Class Export
                     doTry()
                 Catch ex As Exception
                     MessageBox.Show("Sorry, an error has occurred.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Me.setFormStatus(True)
                 End Try
             End If
 
@@ -38,8 +39,8 @@ Partial Public Class Export
         Else
 
             Me.setProgress(0)
-            ' The panel is re-enabled only after StoppedByException; a normal finish exits the
-            ' application.
+            ' The panel is re-enabled after StoppedByException or an error caught in
+            ' btnExport_Click; a normal finish exits the application.
             Me.setFormStatus(False)
 
             ExportSettings.LoadSettings()

@@ -188,12 +188,15 @@ Public Class Image
         Width = CInt(img.Width / resizeFactor)
 
         ' imageResize disposes the source bitmap, which releases GDI+'s hold on the source file.
-        img = imageResize(img, Height, Width)
-        ' Saved through a FileStream, whose path the runtime maps, so the file lands in its folder.
-        Using output As New FileStream(outputFile, FileMode.Create)
-            img.Save(output, ImageFormat.Jpeg)
-        End Using
-        img.Dispose()
+        Try
+            img = imageResize(img, Height, Width)
+            ' Saved through a FileStream, whose path the runtime maps, so the file lands in its folder.
+            Using output As New FileStream(outputFile, FileMode.Create)
+                img.Save(output, ImageFormat.Jpeg)
+            End Using
+        Finally
+            img.Dispose()
+        End Try
         img = Nothing
 
     End Sub
@@ -215,6 +218,7 @@ Public Class Image
             (bitmp.PixelFormat = System.Drawing.Imaging.PixelFormat.Undefined) Or _
             (bitmp.PixelFormat = System.Drawing.Imaging.PixelFormat.Format16bppArgb1555) Or _
             (bitmp.PixelFormat = System.Drawing.Imaging.PixelFormat.Format16bppGrayScale) Then
+            bitmp.Dispose()
             Throw New NotSupportedException("Pixel format of the image is not supported.")
         End If
 
