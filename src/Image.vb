@@ -215,7 +215,6 @@ Public Class Image
             (bitmp.PixelFormat = System.Drawing.Imaging.PixelFormat.Format4bppIndexed) Or _
             (bitmp.PixelFormat = System.Drawing.Imaging.PixelFormat.Format8bppIndexed) Or _
             (bitmp.PixelFormat = System.Drawing.Imaging.PixelFormat.Undefined) Or _
-            (bitmp.PixelFormat = System.Drawing.Imaging.PixelFormat.Undefined) Or _
             (bitmp.PixelFormat = System.Drawing.Imaging.PixelFormat.Format16bppArgb1555) Or _
             (bitmp.PixelFormat = System.Drawing.Imaging.PixelFormat.Format16bppGrayScale) Then
             bitmp.Dispose()
